@@ -1,0 +1,46 @@
+Option Strict On
+Option Explicit On
+
+
+<Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(), _
+ Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "10.0.0.0"), _
+ Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+Partial Public NotInheritable Class MySettings
+    Inherits Global.System.Configuration.ApplicationSettingsBase
+
+    Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings), MySettings)
+
+    Public Shared ReadOnly Property [Default]() As MySettings
+        Get
+            Return defaultInstance
+        End Get
+    End Property
+
+    <Global.System.Configuration.UserScopedSettingAttribute(), _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.Configuration.DefaultSettingValueAttribute("500, 52")> _
+    Public Property Bir() As Global.System.Drawing.Point
+        Get
+            Return CType(Me("Bir"), Global.System.Drawing.Point)
+        End Get
+        Set(ByVal value As Global.System.Drawing.Point)
+            Me("Bir") = value
+        End Set
+    End Property
+End Class
+
+Namespace My
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.JalsaTia.MySettings
+            Get
+                Return Global.JalsaTia.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace
