@@ -39,6 +39,7 @@ Module Gantt
                     Globals.ThisAddIn.Application.Worksheets("…").visible = XlSheetVisibility.xlSheetVisible
                     Globals.ThisAddIn.Application.Worksheets("…").select()
                     yenisayfa = Globals.ThisAddIn.Application.Worksheets("…")
+                    sira2 = yenisayfa.Range("I2").Value
                 End If
                 ' A very hidden sheet cannot be unhidden from Excel's own sheet menu.
                 yenisayfa.Visible = XlSheetVisibility.xlSheetVeryHidden

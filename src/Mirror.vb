@@ -100,7 +100,7 @@ Module Mirror
                 ' looked up when it is not there.
                 If Waterfall.varmi = False Then
                     sheet2 = Globals.ThisAddIn.Application.Worksheets.Add
-                    sheet2.Name = "ï"
+                    sheet2.Name = wftrad
                     Waterfall.varmi = True
                     ' I3 holds the next free offset in the block area and I4 the count of charts
                     ' made. Both start at zero on a new sheet.
@@ -111,7 +111,7 @@ Module Mirror
                 Else
                     ' Reusing the existing sheet resumes both counters, so blocks from earlier
                     ' charts are not overwritten.
-                    sheet2 = Globals.ThisAddIn.Application.Worksheets("ï")
+                    sheet2 = Globals.ThisAddIn.Application.Worksheets(wftrad)
                     say = CInt(sheet2.Range("I3").Value)
                     sayi = CInt(sheet2.Range("I4").Value)
 
@@ -123,18 +123,18 @@ Module Mirror
                     ' alan(c) is the header cell of column c, and indexing a single cell with (si)
                     ' steps down that column, so this links row si of the first column. Row si of
                     ' the selection always maps to row say + si of the hidden block.
-                    Globals.ThisAddIn.Application.Worksheets("ï").cells(say + si, 20) = "=+" & ssheet & "!" + alan(1)(si).address
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 20) = "=+" & ssheet & "!" + alan(1)(si).address
 
-                    Globals.ThisAddIn.Application.Worksheets("ï").cells(say + si, 23) = "=+" & ssheet & "!" + alan(2)(si).address
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 23) = "=+" & ssheet & "!" + alan(2)(si).address
 
-                    Globals.ThisAddIn.Application.Worksheets("ï").cells(say + si, 24) = "=+" & ssheet & "!" + alan(3)(si).address
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 24) = "=+" & ssheet & "!" + alan(3)(si).address
 
                 Next
                 ' The headers of the second and third columns become the series names in U and V.
                 ' T stays empty in the header row.
-                Globals.ThisAddIn.Application.Worksheets("ï").cells(say + 1, 21) = "=+" & ssheet & "!" + alan(2)(1).address
+                Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + 1, 21) = "=+" & ssheet & "!" + alan(2)(1).address
 
-                Globals.ThisAddIn.Application.Worksheets("ï").cells(say + 1, 22) = "=+" & ssheet & "!" + alan(3)(1).address
+                Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + 1, 22) = "=+" & ssheet & "!" + alan(3)(1).address
 
                 For si = 2 To satir
 
@@ -142,20 +142,20 @@ Module Mirror
                     ' absolute value of column X. The first series therefore always extends left
                     ' and the second right, whatever their signs. For example, W = 5 and X = -3
                     ' give U = -5 and V = 3.
-                    Globals.ThisAddIn.Application.Worksheets("ï").cells(say + si, 21) = "=-ABS(" + Globals.ThisAddIn.Application.Worksheets("ï").cells(say + si, 23).address + ")"
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 21) = "=-ABS(" + Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 23).address + ")"
 
-                    Globals.ThisAddIn.Application.Worksheets("ï").cells(say + si, 22) = "=ABS(" + Globals.ThisAddIn.Application.Worksheets("ï").cells(say + si, 24).address + ")"
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 22) = "=ABS(" + Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 24).address + ")"
 
                 Next
 
                 ' The label range is W:X, the raw signed values, so labels keep their sign even
                 ' though the bars use absolute values.
-                labelRange = Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets("ï").cells(say + 1, 23), Globals.ThisAddIn.Application.Worksheets("ï").cells(say + satir, 24))
+                labelRange = Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + 1, 23), Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + satir, 24))
                 ' The chart data covers T:V, with the header row in row say + 1. SetSourceData by
                 ' columns then uses T as categories and U and V as the two series. The label
                 ' values come from W:X in the same rows, so both ranges must keep their rows
                 ' aligned.
-                sourceRange = Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets("ï").cells(say + 1, 20), Globals.ThisAddIn.Application.Worksheets("ï").cells(say + satir, 22))
+                sourceRange = Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + 1, 20), Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + satir, 22))
                 sayi = sayi + 1
 
                 ' Row sayi of column E stores the address of this chart's block. guncelle(n) reads
@@ -554,10 +554,10 @@ Module Mirror
         vbc = True
 
         ' Column E row nr holds the T:X address written by mirror1.
-        chart = Globals.ThisAddIn.Application.Worksheets("ï").cells(nr, 5).value
+        chart = Globals.ThisAddIn.Application.Worksheets(wftrad).cells(nr, 5).value
         ' This range is on the hidden sheet, so alan(4) and alan(5) are the W and X columns of raw
         ' signed values.
-        alan = Globals.ThisAddIn.Application.Worksheets("ï").range(chart)
+        alan = Globals.ThisAddIn.Application.Worksheets(wftrad).range(chart)
 
         ' check1 runs again on the whole T:X block. A False result shows the same message as
         ' creation and leaves the chart unchanged.
@@ -625,7 +625,7 @@ Module Mirror
         Dim sayfa, m, p As Integer
         ' This does nothing unless the shared flag says the hidden sheet exists.
         If Waterfall.varmi = True Then
-            satir = Globals.ThisAddIn.Application.Worksheets("ï").Range("I4").Value
+            satir = Globals.ThisAddIn.Application.Worksheets(wftrad).Range("I4").Value
             sayfa = Globals.ThisAddIn.Application.Worksheets.Count
             For m = 1 To sayfa
                 p = Globals.ThisAddIn.Application.Worksheets(m).chartobjects.count

@@ -201,6 +201,7 @@ Partial Class Ribbon1
         Me.Group3.Items.Add(Me.Button4)
         Me.Group3.Items.Add(Me.Button5)
         Me.Group3.Items.Add(Me.Button144)
+        Me.Group3.Items.Add(Me.Button14)
         Me.Group3.Label = "Info"
         Me.Group3.Name = "Group3"
         '

@@ -107,6 +107,11 @@ Module Waterfall
     Public varmi As Boolean = False
 
     ''' <summary>
+    ''' The name of the very hidden helper sheet that Waterfall, Gantt, Mirror and Donut share.
+    ''' </summary>
+    Public Const wftrad As String = "…"
+
+    ''' <summary>
     ''' This is the entry point that builds one waterfall chart from the selection. The selection
     ''' must be exactly 3 columns and at least 3 rows: a header row, one or more change rows and a
     ''' closing total row.
