@@ -172,7 +172,7 @@ Public Class ChartTests
 
     <Test>
     Public Sub NonNumericTablesAreRefused()
-        Table("A1", "Task,Start,Days", "T1,2024-01-10,five")
+        Table("A1", "Task,Start,Days", "T1,soon,5")
         Table("E1", "Task,Start,End", "T1,2024-01-10,7")
         Table("I1", "Cat,Sub,Value", "Fruit,Apple,3")
         Table("M1", "Region,Plan,Actual", "North,x,1")

@@ -78,6 +78,7 @@ Public Class XtrasInfoTests
         Assert.That(Printed(), Does.StartWith("ribbon tab JalsaTia: Charts [Waterfall Chart, Gantt Chart, Mirror Chart, BubbleX Chart, Double Donut]; Xtras [1.000, 0,12, CoFo, Header1, Header2, PageCopy]; Info [Tips, Web, About, Fix, Refresh]"))
 
         Assert.That(ThisAddIn.hand(1), [Is].EqualTo(first))
+        Assert.That(ThisAddIn.formum(1).Owner.Handle.ToInt32(), [Is].EqualTo(first))
         Assert.That(ThisAddIn.ps, [Is].GreaterThan(1))
         Assert.That(ThisAddIn.hand(ThisAddIn.ps), [Is].EqualTo(App.Hwnd).And.Not.EqualTo(first))
         Dim pane = ThisAddIn.formum(ThisAddIn.ps)

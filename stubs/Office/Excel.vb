@@ -264,7 +264,7 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public Function Add(Optional ByVal Before As Object = Nothing, Optional ByVal After As Object = Nothing) As Object
+        Public Function Add() As Object
             Return Book.AddSheet()
         End Function
     End Class
@@ -337,15 +337,14 @@ Namespace Microsoft.Office.Interop.Excel
             Book.ActiveChart = Nothing
         End Sub
 
-        ''' <summary>The copy is named as Excel names it, placed before or after a sheet, and active.</summary>
-        Public Sub Copy(Optional ByVal Before As Object = Nothing, Optional ByVal After As Object = Nothing)
+        ''' <summary>The copy is named as Excel names it, placed after a sheet (else last), and active.</summary>
+        Public Sub Copy(Optional ByVal After As Object = Nothing)
             Dim n = 2
             While Book.Sheets.Find(Name & " (" & n & ")") IsNot Nothing
                 n += 1
             End While
             Dim ws As New Worksheet(Book, XL.CopyTo(Name & " (" & n & ")"))
-            Dim at = If(After IsNot Nothing, Book.SheetList.IndexOf(After) + 1, If(Before IsNot Nothing, Book.SheetList.IndexOf(Before), Book.SheetList.Count))
-            Book.SheetList.Insert(at, ws)
+            Book.SheetList.Insert(If(After Is Nothing, Book.SheetList.Count, Book.SheetList.IndexOf(After) + 1), ws)
             Book.SyncPositions()
             ws.Activate()
         End Sub
@@ -356,7 +355,6 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Function ChartObjects(Optional ByVal Index As Object = Nothing) As Object
             If Index Is Nothing Then Return New ChartObjects(ChartList)
-            If TypeOf Index Is String Then Return ChartList.First(Function(o) o.Name = CStr(Index))
             Return ChartList(CInt(Index) - 1)
         End Function
 
