@@ -176,14 +176,16 @@ Public Class ChartTests
         Table("E1", "Task,Start,End", "T1,2024-01-10,7")
         Table("I1", "Cat,Sub,Value", "Fruit,Apple,3")
         Table("M1", "Region,Plan,Actual", "North,x,1")
+        Table("Q1", "Item,2020,2019", "Sales,x,1", "Total,2,1")
         Dim printed = Run("select A1:C2", "click Gantt Chart", "press OK", "press OK",
                           "select E1:G2", "click Gantt Chart", "check Start date and end date", "press OK", "press OK",
                           "click Gantt Chart", "check Start date and duration", "press Cancel",
                           "select I1:K2", "click Double Donut", "press OK", "press OK",
-                          "select M1:O2", "click Mirror Chart", "press OK", "press OK")
+                          "select M1:O2", "click Mirror Chart", "press OK", "press OK",
+                          "select Q1:S3", "click Waterfall Chart", "press OK", "press OK")
 
         Dim refusals = printed.Split({"window Data Table Error: Non-numeric value for numeric field in Table"}, StringSplitOptions.None).Length - 1
-        Assert.That(refusals, [Is].EqualTo(4))
+        Assert.That(refusals, [Is].EqualTo(5))
         Assert.That(Sheet().ChartObjects().Count, [Is].EqualTo(0))
     End Sub
 

@@ -92,5 +92,6 @@ Public Class XtrasInfoTests
 
         Assert.That(printed, Does.Contain("window Mirror Chart:").And.Contains("window Gantt Chart:"))
         Assert.That(ThisAddIn.menuacik, [Is].False)
+        Assert.That(System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().Any(Function(f) f.Visible AndAlso (TypeOf f Is DialogMR OrElse TypeOf f Is DialogGA)), [Is].False)
     End Sub
 End Class
