@@ -23,8 +23,9 @@ Module Bubble
             ' Expected layout is a header row over data rows, with columns name, X, Y and bubble
             ' size. Count > 1 means at least one data row under the header.
             If Count > 1 And Field = 4 Then
-                For i As Integer = 1 To Count
-                    ' R(2) is the header cell of column 2, and .Item(i + 1) moves i rows below it.
+                For i As Integer = 1 To Count - 1
+                    ' R(2) is the header cell of column 2, and .Item(i + 1) moves i rows below it,
+                    ' so i from 1 to Count - 1 covers the data rows.
                     ' BlankX stays True only if no negative X is found, and that later pins the X
                     ' axis minimum to 0.
                     If R.Item(2).Item(i + 1).value < 0 Then BlankX = False

@@ -134,6 +134,7 @@ Public Class ChartTests
     <Test>
     Public Sub BubbleChartLabelsAndAxes()
         Table("A1", "Name,X,Y,Size", "Alpha,1,2,3", "Beta,4,5,6")
+        Table("B4", "-1,-1")
         Table("F1", "Name,X,Y,Size", "Gamma,-1,2,3")
         Run("select A1:D3", "click BubbleX Chart", "check Above", "check Value (Y)", "press OK")
         Run("select F1:I2", "click BubbleX Chart", "check Centre", "uncheck Value (Y)", "press OK")
