@@ -540,7 +540,8 @@ Module Mirror
         guncelle(49)
     End Sub
     ''' <summary>
-    ''' Refreshes the labels and colours of chart "MR" + nr from its block on the hidden sheet.
+    ''' Refreshes the labels and colours of chart "MR" + nr, or of the chart sheet "PXMR" + nr, from
+    ''' its block on the hidden sheet.
     ''' Labels are plain text, so without this they would keep showing the values from the time the
     ''' chart was created.
     ''' </summary>
@@ -581,6 +582,10 @@ Module Mirror
             Next
             Dim charty As Chart
             charty = Globals.ThisAddIn.Application.ActiveChart
+            ' A chart moved to a new sheet is the chart sheet "PXMR" + nr instead.
+            For m = 1 To Globals.ThisAddIn.Application.ActiveWorkbook.Sheets.Count
+                If Globals.ThisAddIn.Application.ActiveWorkbook.Sheets(m).Name = "PXMR" + nr.ToString Then charty = Globals.ThisAddIn.Application.ActiveWorkbook.Sheets(m)
+            Next
 
             ' The count minus one skips the header row, so point u is data row u + 1.
             For u = 1 To alan.Rows.Count - 1

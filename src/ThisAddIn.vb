@@ -25,6 +25,8 @@ Public Class ThisAddIn
 
     Private Sub ThisAddIn_Startup(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Startup
         pencere()
+        ' A workbook that was open before the add-in started gets the reconnect that WorkbookOpen gives.
+        If Application.Workbooks.Count > 0 Then Application_WorkbookOpen(Application.ActiveWorkbook)
     End Sub
 
     Private Sub ThisAddIn_Shutdown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shutdown

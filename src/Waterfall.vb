@@ -793,8 +793,9 @@ Module Waterfall
         Dim a, k, i, f1, f2, Sayi2 As Integer
         Dim ad1, ad2, formul1, formul2, sayfaad, alanad, alanad2 As String
         Dim bw, bw2 As Boolean
-        Dim appac As Worksheet = Globals.ThisAddIn.Application.ActiveSheet
-        Dim ilk As Range = Globals.ThisAddIn.Application.Selection
+        ' The active sheet may be a chart sheet, and its selection a chart area.
+        Dim appac As Object = Globals.ThisAddIn.Application.ActiveSheet
+        Dim ilk As Object = Globals.ThisAddIn.Application.Selection
 
         varmi = False
         sayfa = Globals.ThisAddIn.Application.Worksheets.Count

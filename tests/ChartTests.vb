@@ -132,6 +132,17 @@ Public Class ChartTests
     End Sub
 
     <Test>
+    Public Sub MirrorOnItsOwnSheetRedrawsAfterEdit()
+        Table("A5", "Region,Men,Women", "West,2,4")
+        Dim printed = Run("select A5:C6", "click Mirror Chart", "check Chart on a new sheet", "press OK", "sheet Sheet1", "put C6 -9",
+                          "click Mirror Chart", "uncheck Chart on a new sheet", "press Cancel")
+
+        Assert.That(printed, Does.Not.Contain("error:"))
+        Dim s2 = CType(App.ActiveWorkbook.Sheets("PXMR1"), Excel.Chart).SeriesCollection(2)
+        Assert.That({s2.Points(1).DataLabel.Text, s2.Points(1).Format.Fill.ForeColor.RGB}, [Is].EqualTo({-9, RGB(0, 130, 59)}))
+    End Sub
+
+    <Test>
     Public Sub BubbleChartLabelsAndAxes()
         Table("A1", "Name,X,Y,Size", "Alpha,1,2,3", "Beta,4,5,6")
         Table("B4", "-1,-1")

@@ -27,30 +27,55 @@ Public Class WorkbookTests
         Assert.That(Values(Helper(), "P1:R2"), [Is].EqualTo(New Object() {"Task", "Start", "Days", "T1", New DateTime(2024, 1, 10).ToOADate(), 5}))
     End Sub
 
-    ''' <summary>
-    ''' As a user runs it: the host started anew, the commands typed on its input. A saved workbook
-    ''' opened again has its waterfall and mirror charts reconnected, so that an edit redraws them.
-    ''' </summary>
-    <Test>
-    Public Sub ReopenedChartsRedrawAfterEdit()
-        Dim file = TempBook()
-        Dim start As New ProcessStartInfo("mono", """" & GetType(ExcelHost).Assembly.Location & """") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
+    ''' <summary>A host started anew, on the file if one is given, with the lines typed on its input; what it printed.</summary>
+    Private Shared Function Session(ByVal file As String, ParamArray lines() As String) As String
+        Dim start As New ProcessStartInfo("mono", """" & GetType(ExcelHost).Assembly.Location & """ " & file) With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
         Dim host = Process.Start(start)
-        For Each line In {"put A1 Item", "put B1 2020", "put C1 2019", "put A2 Sales", "put B2 50", "put C2 30", "put A3 Costs", "put B3 10", "put C3 40",
-                          "put A4 Total", "put B4 60", "put C4 70", "select A1:C4", "click Waterfall Chart", "press OK",
-                          "put E1 Region", "put F1 Plan", "put G1 Actual", "put E2 North", "put F2 5", "put G2 -3", "select E1:G2", "click Mirror Chart", "press OK",
-                          "save " & file, "open " & file, "put B2 80", "put F2 -9", "show", "quit"}
+        For Each line In lines
             host.StandardInput.WriteLine(line)
         Next
         host.StandardInput.Close()
         Dim printed = host.StandardOutput.ReadToEnd()
         host.WaitForExit()
+        Return printed
+    End Function
+
+    ''' <summary>
+    ''' As a user runs it: the host started anew on a saved workbook, as the README's start command
+    ''' does. Its waterfall and mirror charts are reconnected, so that an edit redraws them, and a
+    ''' new chart can be made.
+    ''' </summary>
+    <Test>
+    Public Sub ReopenedChartsRedrawAfterEdit()
+        Dim file = TempBook()
+        Session("", "put A1 Item", "put B1 2020", "put C1 2019", "put A2 Sales", "put B2 50", "put C2 30", "put A3 Costs", "put B3 10", "put C3 40",
+                "put A4 Total", "put B4 60", "put C4 70", "select A1:C4", "click Waterfall Chart", "press OK",
+                "put E1 Region", "put F1 Plan", "put G1 Actual", "put E2 North", "put F2 5", "put G2 -3", "select E1:G2", "click Mirror Chart", "press OK",
+                "save " & file, "quit")
+        Dim printed = Session(file, "put B2 80", "put F2 -9", "put I1 Task", "put J1 Start", "put K1 Days", "put I2 Plan", "put J2 2024-03-01", "put K2 4",
+                              "select I1:K2", "click Gantt Chart", "press OK", "show", "quit")
         IO.File.Delete(file)
 
-        Dim reopened = printed.Substring(printed.LastIndexOf("> show"))
-        Assert.That(reopened, Does.Contain("chart PXWF1 on Sheet1").And.Contains("series 2 """": values 0 50 30 0;"))
-        Assert.That(reopened, Does.Contain("point 2: DataLabel.Text=50 "))
-        Assert.That(reopened, Does.Contain("chart MR1 on Sheet1").And.Contains("point 1: DataLabel.font.color=16777215 DataLabel.Text=-9 "))
+        Assert.That(printed, Does.Not.Contain("error:"))
+        Assert.That(printed, Does.Contain("chart PXWF1 on Sheet1").And.Contains("series 2 """": values 0 50 30 0;"))
+        Assert.That(printed, Does.Contain("point 2: DataLabel.Text=50 "))
+        Assert.That(printed, Does.Contain("chart MR1 on Sheet1").And.Contains("point 1: DataLabel.font.color=16777215 DataLabel.Text=-9 "))
+        Assert.That(printed, Does.Contain("chart Chart 3 on Sheet1: xlBarStacked, source …!$Q$2:$R$2"))
+    End Sub
+
+    ''' <summary>A workbook saved with a chart sheet active opens, and its embedded chart is reconnected.</summary>
+    <Test>
+    Public Sub WorkbookSavedOnAChartSheetOpens()
+        Dim file = TempBook()
+        Table("E1", "Region,Plan,Actual", "North,5,-3")
+        Table("A1", "Item,2020,2019", "Sales,50,30", "Total,60,70")
+        Run("select E1:G2", "click Mirror Chart", "press OK", "select A1:C3", "click Waterfall Chart", "check Chart on a new sheet", "press OK", "save " & file,
+            "sheet Sheet1", "click Waterfall Chart", "uncheck Chart on a new sheet", "press Cancel")
+        Dim printed = Run("open " & file, "sheet Sheet1", "put F2 -7")
+        IO.File.Delete(file)
+
+        Assert.That(printed, Does.Not.Contain("error:"))
+        Assert.That(Chart().Chart.SeriesCollection(1).Points(1).DataLabel.Text, [Is].EqualTo(-7))
     End Sub
 
     <Test>
