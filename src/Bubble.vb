@@ -59,10 +59,10 @@ Module Bubble
                         .SeriesCollection.NewSeries
                         ' These are set as formula strings, so the chart stays linked to the cells
                         ' instead of holding copied values.
-                        .SeriesCollection(q).Name = "=" + Globals.ThisAddIn.Application.ActiveSheet.name + "!" + R(1).Item(q + 1).address
-                        .SeriesCollection(q).XValues = "=" + Globals.ThisAddIn.Application.ActiveSheet.name + "!" + R(2).Item(q + 1).address
-                        .SeriesCollection(q).Values = "=" + Globals.ThisAddIn.Application.ActiveSheet.name + "!" + R(3).Item(q + 1).address
-                        .SeriesCollection(q).BubbleSizes = "=" + Globals.ThisAddIn.Application.ActiveSheet.name + "!" + R(4).Item(q + 1).address
+                        .SeriesCollection(q).Name = "='" + Globals.ThisAddIn.Application.ActiveSheet.name + "'!" + R(1).Item(q + 1).address
+                        .SeriesCollection(q).XValues = "='" + Globals.ThisAddIn.Application.ActiveSheet.name + "'!" + R(2).Item(q + 1).address
+                        .SeriesCollection(q).Values = "='" + Globals.ThisAddIn.Application.ActiveSheet.name + "'!" + R(3).Item(q + 1).address
+                        .SeriesCollection(q).BubbleSizes = "='" + Globals.ThisAddIn.Application.ActiveSheet.name + "'!" + R(4).Item(q + 1).address
                         .SeriesCollection(q).ApplyDataLabels()
 
                         ' A pos outside 1 to 5 leaves Excel's default label position.
@@ -112,8 +112,8 @@ Module Bubble
                     ' fonts are set below.
                     .SetElement(Microsoft.Office.Core.MsoChartElementType.msoElementPrimaryCategoryAxisTitleBelowAxis)
                     .SetElement(Microsoft.Office.Core.MsoChartElementType.msoElementPrimaryValueAxisTitleRotated)
-                    .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlCategory, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).axistitle.caption = "=" + Globals.ThisAddIn.Application.ActiveSheet.name + "!" + R(2).Item(1).address
-                    .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).axistitle.caption = "=" + Globals.ThisAddIn.Application.ActiveSheet.name + "!" + R(3).Item(1).address
+                    .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlCategory, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).axistitle.caption = "='" + Globals.ThisAddIn.Application.ActiveSheet.name + "'!" + R(2).Item(1).address
+                    .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).axistitle.caption = "='" + Globals.ThisAddIn.Application.ActiveSheet.name + "'!" + R(3).Item(1).address
                     .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlCategory, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).axistitle.font.name = "Calibri"
                     .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).axistitle.font.name = "Calibri"
                     .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlCategory, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).axistitle.font.size = 11
@@ -132,7 +132,7 @@ Module Bubble
                 ' area. Its text links to the column 4 header. WC is the sheet that was active
                 ' before the chart was added.
                 Globals.ThisAddIn.Application.ActiveChart.Shapes.AddLabel(Microsoft.Office.Core.MsoTextOrientation.msoTextOrientationHorizontal, 450, 150, 50, 25).Select()
-                Globals.ThisAddIn.Application.Selection.Formula = "=" + WC.Name + "!" + R(4).Item(1).address
+                Globals.ThisAddIn.Application.Selection.Formula = "='" + WC.Name + "'!" + R(4).Item(1).address
                 Globals.ThisAddIn.Application.Selection.font.name = "Calibri"
                 Globals.ThisAddIn.Application.Selection.font.color = RGB(0, 0, 0)
                 Globals.ThisAddIn.Application.Selection.font.size = 11

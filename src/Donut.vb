@@ -184,17 +184,17 @@ Module Donut
 
                     m = m + 1
 
-                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + m, 27).value = "=" & yr.Name & "!" & xp(1, i)
-                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + m, 28).value = "=" & yr.Name & "!" & xp(2, i)
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + m, 27).value = "='" & yr.Name & "'!" & xp(1, i)
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + m, 28).value = "='" & yr.Name & "'!" & xp(2, i)
                     ' Pair total: SUMIFS over the value column where both category and subcategory
                     ' match this row. With x = 10 and m = 1, it lands in AD11.
-                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + m, 30).formula = "=sumifs(" + yr.Name + "!" + pr(3)(1).address() + ":" + pr(3)(y).address() + "," + yr.Name + "!" + pr(1)(1).address() + ":" + pr(1)(y).address() + "," + Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + m, 27).address() + "," + yr.Name + "!" + pr(2)(1).address() + ":" + pr(2)(y).address() + "," + Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + m, 28).address() + ")"
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + m, 30).formula = "=sumifs('" + yr.Name + "'!" + pr(3)(1).address() + ":" + pr(3)(y).address() + ",'" + yr.Name + "'!" + pr(1)(1).address() + ":" + pr(1)(y).address() + "," + Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + m, 27).address() + ",'" + yr.Name + "'!" + pr(2)(1).address() + ":" + pr(2)(y).address() + "," + Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + m, 28).address() + ")"
 
                 Next i
 
                 For m = 1 To b
 
-                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(a + x + m, 28).value = "=" & yr.Name & "!" & xn2(m - 1)
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(a + x + m, 28).value = "='" & yr.Name & "'!" & xn2(m - 1)
                     ' With y0 = 3 this writes column 29 (AC) and matches on column 28 (AB). It
                     ' sums the AD pair totals whose AA category equals this row's category.
                     Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + a + m, 26 + y0).formula = "=sumif(" + Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + 1, 27), Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + a, 27)).Address + "," + Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + a + m, 27 + y0 - 2).address() + "," + Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + 1, 30), Globals.ThisAddIn.Application.Worksheets(wftrad).cells(x + a, 30)).Address + ")"
@@ -265,7 +265,7 @@ Module Donut
 
 
                     ' Category points follow the pair points, so they are numbered a+1 to a+b.
-                    ' Each is painted mxp(1..b). More than 20 categories overruns mxp.
+                    ' They are painted mxp(1..20) in turn, so colours repeat after 20 categories.
                     n = 1
                     For y = a + 1 To a + xn.Length()
                         With .SeriesCollection(1).Points(y)
@@ -274,7 +274,7 @@ Module Donut
                         ' Reads back the colour Excel actually stored, so each pair point painted
                         ' below matches its category exactly.
                         mxp(n) = .SeriesCollection(1).Points(y).Format.Fill.ForeColor.RGB
-                        n = n + 1
+                        n = n Mod 20 + 1
                     Next y
 
                     For i = 0 To xn.Length - 1
@@ -283,7 +283,7 @@ Module Donut
                             ' takes its category's colour.
                             If ar(1)(y).value = xn(i) Then
                                 With .SeriesCollection(2).Points(y)
-                                    .Format.Fill.ForeColor.RGB = mxp(i + 1)
+                                    .Format.Fill.ForeColor.RGB = mxp(i Mod 20 + 1)
                                 End With
                             End If
 

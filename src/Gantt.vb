@@ -49,7 +49,7 @@ Module Gantt
                         For ad1 = 1 To ganttalan.Columns.Count
                             ' Helper cells hold formulas pointing at the source cells, so the
                             ' chart follows later edits to the table.
-                            Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ad1 - 1) = "=" + gasayfa.Name + "!" + ganttalan(ad1)(ad).address
+                            Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ad1 - 1) = "='" + gasayfa.Name + "'!" + ganttalan(ad1)(ad).address
                             Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ad1 - 1).numberformat = "General"
                         Next
                     Next
@@ -57,10 +57,10 @@ Module Gantt
                     For ad = 1 To ganttalan.Rows.Count
 
                         For ad1 = 1 To ganttalan.Columns.Count - 1
-                            Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ad1 - 1) = "=" + gasayfa.Name + "!" + ganttalan(ad1)(ad).address
+                            Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ad1 - 1) = "='" + gasayfa.Name + "'!" + ganttalan(ad1)(ad).address
                             Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ad1 - 1).numberformat = "General"
                         Next
-                        Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ganttalan.Columns.Count) = "=" + gasayfa.Name + "!" + ganttalan(ganttalan.Columns.Count)(ad).address
+                        Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ganttalan.Columns.Count) = "='" + gasayfa.Name + "'!" + ganttalan(ganttalan.Columns.Count)(ad).address
                         Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ganttalan.Columns.Count).numberformat = "General"
                         devamet = (ad > 1)
                         If devamet = True Then

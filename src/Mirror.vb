@@ -123,18 +123,18 @@ Module Mirror
                     ' alan(c) is the header cell of column c, and indexing a single cell with (si)
                     ' steps down that column, so this links row si of the first column. Row si of
                     ' the selection always maps to row say + si of the hidden block.
-                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 20) = "=+" & ssheet & "!" + alan(1)(si).address
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 20) = "=+'" & ssheet & "'!" + alan(1)(si).address
 
-                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 23) = "=+" & ssheet & "!" + alan(2)(si).address
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 23) = "=+'" & ssheet & "'!" + alan(2)(si).address
 
-                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 24) = "=+" & ssheet & "!" + alan(3)(si).address
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + si, 24) = "=+'" & ssheet & "'!" + alan(3)(si).address
 
                 Next
                 ' The headers of the second and third columns become the series names in U and V.
                 ' T stays empty in the header row.
-                Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + 1, 21) = "=+" & ssheet & "!" + alan(2)(1).address
+                Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + 1, 21) = "=+'" & ssheet & "'!" + alan(2)(1).address
 
-                Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + 1, 22) = "=+" & ssheet & "!" + alan(3)(1).address
+                Globals.ThisAddIn.Application.Worksheets(wftrad).cells(say + 1, 22) = "=+'" & ssheet & "'!" + alan(3)(1).address
 
                 For si = 2 To satir
 
@@ -567,21 +567,19 @@ Module Mirror
 
             cname = "MR" + nr.ToString
             sayfa = Globals.ThisAddIn.Application.Worksheets.Count
-            ' Every worksheet is scanned and a matching chart is selected. The code after the loop
-            ' relies on that selection making it the ActiveChart, and if several charts match, the
-            ' last one wins.
+            Dim charty As Chart
+            ' Every worksheet is scanned for the matching chart, which need not be on the active
+            ' sheet, and if several charts match, the last one wins.
             For m = 1 To sayfa
                 p = Globals.ThisAddIn.Application.Worksheets(m).chartobjects.count
                 If p <> 0 Then
                     For n = 1 To p
                         If Globals.ThisAddIn.Application.Worksheets(m).chartobjects(n).name = cname Then
-                            Globals.ThisAddIn.Application.Worksheets(m).chartobjects(n).select
+                            charty = Globals.ThisAddIn.Application.Worksheets(m).chartobjects(n).chart
                         End If
                     Next
                 End If
             Next
-            Dim charty As Chart
-            charty = Globals.ThisAddIn.Application.ActiveChart
             ' A chart moved to a new sheet is the chart sheet "PXMR" + nr instead.
             For m = 1 To Globals.ThisAddIn.Application.ActiveWorkbook.Sheets.Count
                 If Globals.ThisAddIn.Application.ActiveWorkbook.Sheets(m).Name = "PXMR" + nr.ToString Then charty = Globals.ThisAddIn.Application.ActiveWorkbook.Sheets(m)
@@ -746,6 +744,15 @@ Module Mirror
                     Next
                 End If
 
+            Next
+            ' A chart moved to a sheet of its own is the chart sheet "PXMR" + number. It has no
+            ' chart object to rebind, so its Calculate event is routed to guncelle directly.
+            For m = 1 To Globals.ThisAddIn.Application.ActiveWorkbook.Sheets.Count
+                cname = Globals.ThisAddIn.Application.ActiveWorkbook.Sheets(m).Name
+                If cname.StartsWith("PXMR") Then
+                    Dim nr As Integer = CInt(cname.Substring(4))
+                    AddHandler CType(Globals.ThisAddIn.Application.ActiveWorkbook.Sheets(m), Chart).Calculate, Sub() guncelle(nr)
+                End If
             Next
         End If
 

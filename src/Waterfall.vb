@@ -113,7 +113,7 @@ Module Waterfall
 
     ''' <summary>
     ''' This is the entry point that builds one waterfall chart from the selection. The selection
-    ''' must be exactly 3 columns and at least 3 rows: a header row, one or more change rows and a
+    ''' must be exactly 3 columns and 3 to 100 rows: a header row, one or more change rows and a
     ''' closing total row.
     ''' </summary>
     Public Sub kontrol()
@@ -121,8 +121,10 @@ Module Waterfall
         'Girilebilecek WFChart sayısı kontrolü
         If wfsayac < 49 Then
             'Seçilen Kullanıcıdan alınan Tablonun odrnek düzene uygun olup olmadıgı kontrolu
-            If Globals.ThisAddIn.Application.Selection.columns.count = 3 And Globals.ThisAddIn.Application.Selection.rows.count > 2 Then
+            ' The per-chart arrays hold at most 100 rows.
+            If Globals.ThisAddIn.Application.Selection.columns.count = 3 And Globals.ThisAddIn.Application.Selection.rows.count > 2 And Globals.ThisAddIn.Application.Selection.rows.count <= 100 Then
                 ' wfsayac becomes the new chart's number; the check above keeps it at 49 or less.
+                ' A refused table gives its number back, so the registry rows stay contiguous.
                 wfsayac = wfsayac + 1
                 ilkalan(wfsayac) = Globals.ThisAddIn.Application.Selection
                 'Yanlış Değer girilmesi kontrolü
@@ -150,10 +152,12 @@ Module Waterfall
 
                     yenisayfa.Visible = XlSheetVisibility.xlSheetVeryHidden
 
-                Else : MsgBox("Non-numeric value for numeric field in Table", , "Data Table Error")
+                Else
+                    wfsayac = wfsayac - 1
+                    MsgBox("Non-numeric value for numeric field in Table", , "Data Table Error")
                 End If
 
-            Else : MsgBox("Table must have 3 columns and at least 3 rows")
+            Else : MsgBox("Table must have 3 columns and 3 to 100 rows")
             End If
         Else : MsgBox("Maximum 49 WFCharts")
         End If
@@ -214,10 +218,10 @@ Module Waterfall
             ' Columns N and O link back to source columns 2 and 3. They lie inside the chart's
             ' source range, so recalculating the source table recalculates the chart and raises
             ' its Calculate event, which hadi handles.
-            Globals.ThisAddIn.Application.ActiveSheet.Cells(sira + i, 14) = "=+" & ilksayfa(wfsayac).Name & "!" & ilkalan(wfsayac).Cells(i, 2).Address
+            Globals.ThisAddIn.Application.ActiveSheet.Cells(sira + i, 14) = "=+'" & ilksayfa(wfsayac).Name & "'!" & ilkalan(wfsayac).Cells(i, 2).Address
         Next i
         For i = 2 To maxrow
-            Globals.ThisAddIn.Application.ActiveSheet.Cells(sira + i, 15) = "=+" & ilksayfa(wfsayac).Name & "!" & ilkalan(wfsayac).Cells(i, 3).Address
+            Globals.ThisAddIn.Application.ActiveSheet.Cells(sira + i, 15) = "=+'" & ilksayfa(wfsayac).Name & "'!" & ilkalan(wfsayac).Cells(i, 3).Address
         Next i
         ' sira is stored in I1 so that yeniacilis can continue from it after reopening.
         sira = sira + maxrow
@@ -262,7 +266,7 @@ Module Waterfall
         ' first empty column A, so the rows must stay contiguous.
         Globals.ThisAddIn.Application.Worksheets("…").cells(wfsayac, 1) = wfsayac.ToString
         Globals.ThisAddIn.Application.Worksheets("…").cells(wfsayac, 2) = "PXWF" & wfsayac.ToString
-        Globals.ThisAddIn.Application.Worksheets("…").cells(wfsayac, 3) = "=+" & ilksayfa(wfsayac).Name & "!" & ilkalan(wfsayac).Address
+        Globals.ThisAddIn.Application.Worksheets("…").cells(wfsayac, 3) = "=+'" & ilksayfa(wfsayac).Name & "'!" & ilkalan(wfsayac).Address
         Globals.ThisAddIn.Application.Worksheets("…").cells(wfsayac, 4) = "=+" & sonalan(wfsayac).Address
 
 
@@ -546,8 +550,8 @@ Module Waterfall
 
     ''' <summary>
     ''' Redraws chart wfs after its source recalculates. Every helper reads the module-level
-    ''' wfsayac, so it is switched to wfs for the call and restored to the saved value on both
-    ''' paths. The next new chart takes its number from that value.
+    ''' wfsayac, so it is switched to wfs for the call and restored to the saved value on every
+    ''' path. The next new chart takes its number from that value.
     ''' </summary>
     Public Sub hadi(ByVal wfs As Integer, ByVal grf As Chart)
         Dim malesef As Boolean = True
@@ -563,16 +567,17 @@ Module Waterfall
             ilksayfa(wfsayac).Activate()
 
             ' Events are off while the helper cells are rewritten, so these writes do not raise
-            ' events back into this code.
+            ' events back into this code. They come back on, and wfsayac is restored, even when
+            ' the rebuild fails.
             Globals.ThisAddIn.Application.EnableEvents = False
-
-            Call adim1()
-            Call Waterfall.tabloyenile()
-            Call Waterfall.grafikyenile(grf)
-
-            Globals.ThisAddIn.Application.EnableEvents = True
-
-            wfsayac = i
+            Try
+                Call adim1()
+                Call Waterfall.tabloyenile()
+                Call Waterfall.grafikyenile(grf)
+            Finally
+                Globals.ThisAddIn.Application.EnableEvents = True
+                wfsayac = i
+            End Try
             ilksayfa(wfs).Activate()
         Else
             wfsayac = i
@@ -827,8 +832,8 @@ Module Waterfall
                     c = formul1.Length - 1
                     d = formul2.Length - 1
                     ' Index 0 is "=", so the scan starts at 1 and keeps the last "+" and the last
-                    ' "!". Example: "=+Data!$A$1:$C$5" gives f1 = 1, f2 = 6 and c = 15, so the
-                    ' sheet name is "Data" and the range is "$A$1:$C$5".
+                    ' "!". Example: "=+'Data'!$A$1:$C$5" gives f1 = 1, f2 = 8 and c = 17, so the
+                    ' sheet name, its quotes trimmed, is "Data" and the range is "$A$1:$C$5".
                     For k = 1 To c
                         bw2 = (formul1(k) = "+")
                         If bw2 = True Then
@@ -843,7 +848,7 @@ Module Waterfall
                     ' This drops the leading "=+". Example: "=+$K$1:$O$5" has d = 10, so
                     ' Substring(2, 9) gives "$K$1:$O$5".
                     alanad = formul2.Substring(2, d - 1)
-                    sayfaad = formul1.Substring(f1 + 1, f2 - f1 - 1)
+                    sayfaad = formul1.Substring(f1 + 1, f2 - f1 - 1).Trim("'"c)
                     alanad2 = formul1.Substring(f2 + 1, c - f2)
 
                     ilksayfa(wfsayac) = Globals.ThisAddIn.Application.Worksheets(sayfaad)

@@ -43,13 +43,14 @@ Public Class WorkbookTests
     ''' <summary>
     ''' As a user runs it: the host started anew on a saved workbook, as the README's start command
     ''' does. Its waterfall and mirror charts are reconnected, so that an edit redraws them, and a
-    ''' new chart can be made.
+    ''' new chart can be made. The waterfall's table was refused once first, which takes no number.
     ''' </summary>
     <Test>
     Public Sub ReopenedChartsRedrawAfterEdit()
         Dim file = TempBook()
-        Session("", "put A1 Item", "put B1 2020", "put C1 2019", "put A2 Sales", "put B2 50", "put C2 30", "put A3 Costs", "put B3 10", "put C3 40",
-                "put A4 Total", "put B4 60", "put C4 70", "select A1:C4", "click Waterfall Chart", "press OK",
+        Session("", "put A1 Item", "put B1 2020", "put C1 2019", "put A2 Sales", "put B2 x", "put C2 30", "put A3 Costs", "put B3 10", "put C3 40",
+                "put A4 Total", "put B4 60", "put C4 70", "select A1:C4", "click Waterfall Chart", "press OK", "press OK",
+                "put B2 50", "click Waterfall Chart", "press OK",
                 "put E1 Region", "put F1 Plan", "put G1 Actual", "put E2 North", "put F2 5", "put G2 -3", "select E1:G2", "click Mirror Chart", "press OK",
                 "save " & file, "quit")
         Dim printed = Session(file, "put B2 80", "put F2 -9", "put I1 Task", "put J1 Start", "put K1 Days", "put I2 Plan", "put J2 2024-03-01", "put K2 4",
@@ -78,6 +79,19 @@ Public Class WorkbookTests
         Assert.That(Chart().Chart.SeriesCollection(1).Points(1).DataLabel.Text, [Is].EqualTo(-7))
     End Sub
 
+    ''' <summary>A mirror chart on a sheet of its own is reconnected when its workbook opens again.</summary>
+    <Test>
+    Public Sub ReopenedMirrorOnItsOwnSheetRedrawsAfterEdit()
+        Dim file = TempBook()
+        Table("A1", "Region,Plan,Actual", "North,5,-3")
+        Run("select A1:C2", "click Mirror Chart", "check Chart on a new sheet", "press OK", "save " & file,
+            "sheet Sheet1", "click Mirror Chart", "uncheck Chart on a new sheet", "press Cancel")
+        Run("open " & file, "sheet Sheet1", "put B2 -7")
+        IO.File.Delete(file)
+
+        Assert.That(CType(App.ActiveWorkbook.Sheets("PXMR1"), Excel.Chart).SeriesCollection(1).Points(1).DataLabel.Text, [Is].EqualTo(-7))
+    End Sub
+
     <Test>
     Public Sub GanttInAReopenedWorkbookGoesBelowTheSavedOnes()
         Dim file = TempBook()
@@ -88,7 +102,7 @@ Public Class WorkbookTests
         IO.File.Delete(file)
 
         Assert.That(Plotted(Chart(1).Chart, 2), [Is].EqualTo({5, 3, 2}))
-        Assert.That(Helper().Range("P6").Formula, [Is].EqualTo("=Sheet1!$A$2"))
+        Assert.That(Helper().Range("P6").Formula, [Is].EqualTo("='Sheet1'!$A$2"))
         Assert.That(Helper().Range("I2").Value, [Is].EqualTo(6))
     End Sub
 End Class

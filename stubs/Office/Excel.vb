@@ -175,9 +175,13 @@ Namespace Microsoft.Office.Interop.Excel
             Next
         End Function
 
-        ''' <summary>A reference such as =Sheet1!$A$2:$A$5 as a range.</summary>
+        ''' <summary>
+        ''' A reference such as =Sheet1!$A$2:$A$5 as a range. As in Excel, a sheet name with a
+        ''' space, a bracket or a sign in it must be quoted: ='Sheet1 (2)'!$A$2.
+        ''' </summary>
         Friend Function Resolve(ByVal reference As String) As Range
             Dim s = reference.TrimStart("="c), k = s.LastIndexOf("!"c)
+            If Not s.StartsWith("'") AndAlso s.Substring(0, k).IndexOfAny(" ()-+,;&".ToCharArray()) >= 0 Then Throw New ArgumentException("invalid reference " & reference)
             Return CType(Worksheets(s.Substring(0, k).Trim("'"c)), Worksheet).Range(s.Substring(k + 1))
         End Function
 

@@ -196,7 +196,7 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Function ToXml(ParamArray where() As XAttribute) As XElement
             Dim x As New XElement("chart", where, New XAttribute("type", CInt(ChartType)), Props.ToXml("props"), ChartArea.ToXml("area"), Legend.ToXml("legend"))
             If Parent Is Book Then x.SetAttributeValue("name", Name)
-            If Source IsNot Nothing Then x.SetAttributeValue("source", "=" & Source.Sheet.Name & "!" & Source.Address)
+            If Source IsNot Nothing Then x.SetAttributeValue("source", "='" & Source.Sheet.Name & "'!" & Source.Address)
             x.Add(SeriesList.Select(Function(s) s.ToXml()))
             x.Add(Shapes.Labels.Select(Function(l) l.ToXml("label")))
             Return x
@@ -254,7 +254,9 @@ Namespace Microsoft.Office.Interop.Excel
             chart.Parent = Me
         End Sub
 
+        ''' <summary>As in Excel, only a chart on the active sheet can be selected.</summary>
         Public Sub [Select]()
+            If Sheet.Book.ActiveSheet IsNot Sheet Then Throw New InvalidOperationException("Select method of ChartObject class failed")
             Sheet.Book.ActiveChart = Chart
             Sheet.Book.Selection = Me
         End Sub
@@ -391,7 +393,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         Private Function Ref(ByVal r As Range) As String
-            Return If(r Is Nothing, Nothing, "=" & r.Sheet.Name & "!" & r.Address)
+            Return If(r Is Nothing, Nothing, "='" & r.Sheet.Name & "'!" & r.Address)
         End Function
 
         Private Function Resolve(ByVal reference As Object) As Range
