@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports System.Drawing
 Imports Microsoft.Office.Interop.Excel
 Imports Excel = Microsoft.Office.Interop.Excel
 Module Gantt

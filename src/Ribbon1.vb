@@ -1,7 +1,4 @@
 Imports Microsoft.Office.Tools.Ribbon
-Imports JalsaTia.MySQLDB
-Imports System.Math
-Imports System.Data.SqlClient
 
 Public Class Ribbon1
     ''' <summary>
