@@ -28,15 +28,15 @@ Module Gantt
                 devamet = varmi = False
                 If devamet = True Then
                     yenisayfa = Globals.ThisAddIn.Application.Worksheets.Add
-                    yenisayfa.Name = "…"
+                    yenisayfa.Name = wftrad
                     varmi = True
                     yenisayfa.Range("I2").Value = 0
                     sira2 = 0
 
                 Else
-                    Globals.ThisAddIn.Application.Worksheets("…").visible = XlSheetVisibility.xlSheetVisible
-                    Globals.ThisAddIn.Application.Worksheets("…").select()
-                    yenisayfa = Globals.ThisAddIn.Application.Worksheets("…")
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).visible = XlSheetVisibility.xlSheetVisible
+                    Globals.ThisAddIn.Application.Worksheets(wftrad).select()
+                    yenisayfa = Globals.ThisAddIn.Application.Worksheets(wftrad)
                     sira2 = yenisayfa.Range("I2").Value
                 End If
                 ' A very hidden sheet cannot be unhidden from Excel's own sheet menu.
@@ -47,37 +47,37 @@ Module Gantt
                         For ad1 = 1 To ganttalan.Columns.Count
                             ' Helper cells hold formulas pointing at the source cells, so the
                             ' chart follows later edits to the table.
-                            Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ad1 - 1) = "='" + gasayfa.Name + "'!" + ganttalan(ad1)(ad).address
-                            Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ad1 - 1).numberformat = "General"
+                            Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ad, 16 + ad1 - 1) = "='" + gasayfa.Name + "'!" + ganttalan(ad1)(ad).address
+                            Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ad, 16 + ad1 - 1).numberformat = "General"
                         Next
                     Next
                 Else
                     For ad = 1 To ganttalan.Rows.Count
 
                         For ad1 = 1 To ganttalan.Columns.Count - 1
-                            Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ad1 - 1) = "='" + gasayfa.Name + "'!" + ganttalan(ad1)(ad).address
-                            Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ad1 - 1).numberformat = "General"
+                            Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ad, 16 + ad1 - 1) = "='" + gasayfa.Name + "'!" + ganttalan(ad1)(ad).address
+                            Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ad, 16 + ad1 - 1).numberformat = "General"
                         Next
-                        Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ganttalan.Columns.Count) = "='" + gasayfa.Name + "'!" + ganttalan(ganttalan.Columns.Count)(ad).address
-                        Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ganttalan.Columns.Count).numberformat = "General"
+                        Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ad, 16 + ganttalan.Columns.Count) = "='" + gasayfa.Name + "'!" + ganttalan(ganttalan.Columns.Count)(ad).address
+                        Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ad, 16 + ganttalan.Columns.Count).numberformat = "General"
                         devamet = (ad > 1)
                         If devamet = True Then
                             ' From the second row on, R gets end minus start as the duration. For
                             ' example, a start of 45000 and an end of 45010 give 10 days. Row 1 is
                             ' the header and is skipped.
-                            Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ganttalan.Columns.Count - 1).value = "=+" + (Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ganttalan.Columns.Count).address) + "-" + (Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ad, 16 + ganttalan.Columns.Count - 2).address)
+                            Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ad, 16 + ganttalan.Columns.Count - 1).value = "=+" + (Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ad, 16 + ganttalan.Columns.Count).address) + "-" + (Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ad, 16 + ganttalan.Columns.Count - 2).address)
                         End If
 
                     Next
 
                 End If
-                z1 = Globals.ThisAddIn.Application.WorksheetFunction.Min(Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + 2, 17), Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ganttalan.Rows.Count, 17)))
+                z1 = Globals.ThisAddIn.Application.WorksheetFunction.Min(Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + 2, 17), Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ganttalan.Rows.Count, 17)))
                 ' Task names in column P, without the header, become the category labels on the
                 ' axis.
-                ssd1 = Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + 2, 16), Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ganttalan.Rows.Count, 16))
+                ssd1 = Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + 2, 16), Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ganttalan.Rows.Count, 16))
                 ' Start and duration in columns Q to R form the two stacked series; the header row
                 ' is left out.
-                ssd = Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + 2, 17), Globals.ThisAddIn.Application.Worksheets("…").cells(sira2 + ganttalan.Rows.Count, 16 + ganttalan.Columns.Count - 1))
+                ssd = Globals.ThisAddIn.Application.Range(Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + 2, 17), Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ganttalan.Rows.Count, 16 + ganttalan.Columns.Count - 1))
 
                 r = ssd.Rows.Count
                 ' The next table is stacked directly below this one. A 5-row selection gives r = 4

@@ -171,12 +171,12 @@ Module Waterfall
         wfsayfa = Globals.ThisAddIn.Application.ActiveSheet
         If varmi = False Then
             yenisayfa = Globals.ThisAddIn.Application.Worksheets.Add()
-            yenisayfa.Name = "…"
+            yenisayfa.Name = wftrad
             varmi = True
             ' I1 holds the next free row offset on the helper sheet, starting at 0.
             yenisayfa.Range("I1").Value = 0
             sira = 0
-        Else : yenisayfa = Globals.ThisAddIn.Application.Worksheets("…")
+        Else : yenisayfa = Globals.ThisAddIn.Application.Worksheets(wftrad)
         End If
     End Sub
 
@@ -264,10 +264,10 @@ Module Waterfall
         ' Registry row n on the helper sheet describes chart n with its number, chart name, source
         ' range formula and helper range formula. yeniacilis reads rows from 1 and stops at the
         ' first empty column A, so the rows must stay contiguous.
-        Globals.ThisAddIn.Application.Worksheets("…").cells(wfsayac, 1) = wfsayac.ToString
-        Globals.ThisAddIn.Application.Worksheets("…").cells(wfsayac, 2) = "PXWF" & wfsayac.ToString
-        Globals.ThisAddIn.Application.Worksheets("…").cells(wfsayac, 3) = "=+'" & ilksayfa(wfsayac).Name & "'!" & ilkalan(wfsayac).Address
-        Globals.ThisAddIn.Application.Worksheets("…").cells(wfsayac, 4) = "=+" & sonalan(wfsayac).Address
+        Globals.ThisAddIn.Application.Worksheets(wftrad).cells(wfsayac, 1) = wfsayac.ToString
+        Globals.ThisAddIn.Application.Worksheets(wftrad).cells(wfsayac, 2) = "PXWF" & wfsayac.ToString
+        Globals.ThisAddIn.Application.Worksheets(wftrad).cells(wfsayac, 3) = "=+'" & ilksayfa(wfsayac).Name & "'!" & ilkalan(wfsayac).Address
+        Globals.ThisAddIn.Application.Worksheets(wftrad).cells(wfsayac, 4) = "=+" & sonalan(wfsayac).Address
 
 
         With graf(wfsayac)
@@ -805,7 +805,7 @@ Module Waterfall
         varmi = False
         sayfa = Globals.ThisAddIn.Application.Worksheets.Count
         For sayi = 1 To sayfa
-            If Globals.ThisAddIn.Application.Worksheets.Item(sayi).name = "…" Then
+            If Globals.ThisAddIn.Application.Worksheets.Item(sayi).name = wftrad Then
                 varmi = True
                 ' sira resumes from I1, so new blocks go below the saved ones.
                 sira = Globals.ThisAddIn.Application.Worksheets.Item(sayi).range("I1").value
@@ -854,8 +854,8 @@ Module Waterfall
                     ilksayfa(wfsayac) = Globals.ThisAddIn.Application.Worksheets(sayfaad)
                     ilkalan(wfsayac) = Globals.ThisAddIn.Application.Worksheets(sayfaad).range(alanad2)
 
-                    sonsayfa(wfsayac) = Globals.ThisAddIn.Application.Worksheets("…")
-                    sonalan(wfsayac) = Globals.ThisAddIn.Application.Worksheets("…").range(alanad)
+                    sonsayfa(wfsayac) = Globals.ThisAddIn.Application.Worksheets(wftrad)
+                    sonalan(wfsayac) = Globals.ThisAddIn.Application.Worksheets(wftrad).range(alanad)
 
                     For i = 1 To sayfa
                         Sayi2 = Globals.ThisAddIn.Application.Worksheets.Item(i).chartobjects.count
