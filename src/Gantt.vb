@@ -106,9 +106,9 @@ Module Gantt
                 Globals.ThisAddIn.Application.ActiveChart.ChartGroups(1).GapWidth = 10
                 ' The earliest start becomes the axis minimum; otherwise the bars would sit far to
                 ' the right of a scale starting at date zero.
-                Globals.ThisAddIn.Application.ActiveChart.Axes(2).MinimumScale = z1
-                Globals.ThisAddIn.Application.ActiveChart.Axes(2).ticklabels.numberformat = "date"
-                Globals.ThisAddIn.Application.ActiveChart.Axes(2).ticklabels.numberformat = "mm.yy"
+                Globals.ThisAddIn.Application.ActiveChart.Axes(XlAxisType.xlValue).MinimumScale = z1
+                Globals.ThisAddIn.Application.ActiveChart.Axes(XlAxisType.xlValue).ticklabels.numberformat = "date"
+                Globals.ThisAddIn.Application.ActiveChart.Axes(XlAxisType.xlValue).ticklabels.numberformat = "mm.yy"
                 ' The start series is hidden, so only the duration segment shows, as a bar
                 ' floating from the start date.
                 Globals.ThisAddIn.Application.ActiveChart.SeriesCollection(1).Fill.Visible = Microsoft.Office.Core.MsoTriState.msoFalse

@@ -206,15 +206,14 @@ Module Mirror
                 charty.ChartGroups(1).GapWidth = 8
                 charty.ChartGroups(1).overlap = 100
 
-                ' These arguments are passed as numbers: xlPrimary (1) selects the category axis
-                ' and xlSecondary (2) the value axis. The low tick-label position keeps the row
-                ' names at the edge instead of at zero in the middle.
-                charty.Axes(XlAxisGroup.xlPrimary, XlAxisGroup.xlPrimary).TickLabelPosition = XlTickLabelPosition.xlTickLabelPositionLow
+                ' The low tick-label position keeps the row names at the edge instead of at zero
+                ' in the middle.
+                charty.Axes(XlAxisType.xlCategory, XlAxisGroup.xlPrimary).TickLabelPosition = XlTickLabelPosition.xlTickLabelPositionLow
                 charty.Legend.Position = Microsoft.Office.Interop.Excel.XlLegendPosition.xlLegendPositionTop
                 ' The value axis and its gridlines are removed. The value scale is not shown
                 ' because the labels carry the signed figures.
-                charty.Axes(XlAxisGroup.xlSecondary, XlAxisGroup.xlPrimary).MajorGridlines.Delete()
-                charty.Axes(XlAxisGroup.xlSecondary, XlAxisGroup.xlPrimary).Delete()
+                charty.Axes(XlAxisType.xlValue, XlAxisGroup.xlPrimary).MajorGridlines.Delete()
+                charty.Axes(XlAxisType.xlValue, XlAxisGroup.xlPrimary).Delete()
                 charty.SeriesCollection(1).ApplyDataLabels()
                 charty.SeriesCollection(2).ApplyDataLabels()
                 charty.SeriesCollection(1).datalabels.font.name = "Comic Sans MS"

@@ -274,11 +274,8 @@ Module Waterfall
             .Legend.Delete()
 
             '**************************kılavuz** çizgilerini kaldırır
-            .Axes(XlAxisGroup.xlPrimary, XlAxisGroup.xlPrimary).MajorGridlines.Delete()
-            ' Together with the line above, the axis type is passed as XlAxisGroup values.
-            ' xlPrimary (1) equals xlCategory and xlSecondary (2) equals xlValue, so the primary
-            ' category and value gridlines are removed.
-            .Axes(XlAxisGroup.xlSecondary, XlAxisGroup.xlPrimary).MajorGridlines.Delete()
+            .Axes(XlAxisType.xlCategory, XlAxisGroup.xlPrimary).MajorGridlines.Delete()
+            .Axes(XlAxisType.xlValue, XlAxisGroup.xlPrimary).MajorGridlines.Delete()
 
             '*****************************Sütun Aralarındaki Boşluğu ayarlama*********************************
             .ChartGroups(1).GapWidth = 0
@@ -369,9 +366,9 @@ Module Waterfall
 
         If DialogWF.lab = True Then
             graf(wfsayac).SeriesCollection(1).ApplyDataLabels()
-            ' Axis type xlPrimary (1) is xlCategory. Its labels are hidden because the data labels
-            ' below carry the category names.
-            graf(wfsayac).Axes(Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).TickLabelposition = Microsoft.Office.Interop.Excel.XlTickLabelPosition.xlTickLabelPositionNone
+            ' The category axis labels are hidden because the data labels below carry the
+            ' category names.
+            graf(wfsayac).Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlCategory, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).TickLabelposition = Microsoft.Office.Interop.Excel.XlTickLabelPosition.xlTickLabelPositionNone
             graf(wfsayac).SeriesCollection(1).DataLabels.ShowCategoryName = True
             ' The category name and the value go on separate lines.
             graf(wfsayac).SeriesCollection(1).DataLabels.Separator = vbLf
