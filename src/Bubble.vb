@@ -149,7 +149,7 @@ Module Bubble
                 ' recolored.
                 Globals.ThisAddIn.Application.Selection.ShapeRange(1).TextFrame2.TextRange.Characters(5).Font.Fill.ForeColor.RGB = RGB(0, 256, 0)
 
-                Globals.ThisAddIn.Application.ActiveChart.Shapes.Item(1).OnAction = CStr(1)
+                Globals.ThisAddIn.Application.ActiveChart.Shapes.Item(1).OnAction = 1
 
                 If DialogBB.ys4 = True Then
                     ' After Location, ActiveSheet is the new chart sheet, so the rename below

@@ -66,8 +66,8 @@ Module Donut
 
 
 
-        yr = CType(Globals.ThisAddIn.Application.ActiveSheet, Excel.Worksheet)
-        pr = CType(Globals.ThisAddIn.Application.Selection, Excel.Range)
+        yr = Globals.ThisAddIn.Application.ActiveSheet
+        pr = Globals.ThisAddIn.Application.Selection
         y = pr.Rows.Count
         y0 = pr.Columns.Count
         kontrol1 = Ek1.check1(pr, "donut")
@@ -230,11 +230,11 @@ Module Donut
                 Globals.ThisAddIn.Application.Selection.font.color = RGB(255, 0, 0)
                 Globals.ThisAddIn.Application.Selection.text = "JalsaTia"
                 Globals.ThisAddIn.Application.Selection.ShapeRange(1).TextFrame2.TextRange.Characters(5).Font.Fill.ForeColor.RGB = RGB(0, 256, 0)
-                Globals.ThisAddIn.Application.ActiveChart.Shapes.Item(CType(1, Object)).OnAction = 1
+                Globals.ThisAddIn.Application.ActiveChart.Shapes.Item(1).OnAction = 1
 
-                DirectCast(Globals.ThisAddIn.Application.ActiveChart, Excel.Chart).SetSourceData(pr, Excel.XlRowCol.xlColumns)
+                Globals.ThisAddIn.Application.ActiveChart.SetSourceData(pr, Excel.XlRowCol.xlColumns)
 
-                With DirectCast(Globals.ThisAddIn.Application.ActiveChart, Excel.Chart)
+                With Globals.ThisAddIn.Application.ActiveChart
                     .SeriesCollection(2).ApplyDataLabels()
                     .SeriesCollection(2).DataLabels.showcategoryname = True
                     .SeriesCollection(2).DataLabels.showvalue = True
@@ -305,7 +305,7 @@ Module Donut
                 ' Moving the chart creates a chart sheet that becomes active, so the rename
                 ' applies to it.
                 If DialogDT.ys5 Then
-                    DirectCast(Globals.ThisAddIn.Application.ActiveChart, Excel.Chart).Location(Excel.XlChartLocation.xlLocationAsNewSheet)
+                    Globals.ThisAddIn.Application.ActiveChart.Location(Excel.XlChartLocation.xlLocationAsNewSheet)
                     Globals.ThisAddIn.Application.ActiveSheet.name = "PXDT" + Globals.ThisAddIn.Application.ActiveSheet.name
                     ThisAddIn.formum(ThisAddIn.ps).Hide()
 

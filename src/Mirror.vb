@@ -87,7 +87,7 @@ Module Mirror
         ' non-numeric data, and it is checked before the shape of the selection.
         vbc = check1(alan, "mirror")
         If vbc = True Then
-            ssheet = CStr(Globals.ThisAddIn.Application.ActiveSheet.name)
+            ssheet = Globals.ThisAddIn.Application.ActiveSheet.name
             sheet1 = Globals.ThisAddIn.Application.ActiveSheet
             satir1 = alan.Row
             sutun1 = alan.Column
@@ -112,8 +112,8 @@ Module Mirror
                     ' Reusing the existing sheet resumes both counters, so blocks from earlier
                     ' charts are not overwritten.
                     sheet2 = Globals.ThisAddIn.Application.Worksheets(wftrad)
-                    say = CInt(sheet2.Range("I3").Value)
-                    sayi = CInt(sheet2.Range("I4").Value)
+                    say = sheet2.Range("I3").Value
+                    sayi = sheet2.Range("I4").Value
 
                 End If
                 ' A very hidden sheet cannot be unhidden from the Excel interface, only from code.
