@@ -5,7 +5,6 @@ Module Bubble
         Dim BlankX As Boolean = True
         Dim BlankY As Boolean = True
         Dim IsValid As Boolean = True
-        Dim JustSelect As DateTime
         Dim WC As Worksheet
         Dim SH As Range
         Dim R As Range

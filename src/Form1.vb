@@ -2,7 +2,6 @@ Imports Awesomium
 Imports Awesomium.Core
 Imports Awesomium.Windows.Forms
 Public Class Form1
-    Private x As Integer = 0
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 

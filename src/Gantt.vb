@@ -1,7 +1,7 @@
 Imports Microsoft.Office.Interop.Excel
 Imports Excel = Microsoft.Office.Interop.Excel
 Module Gantt
-    Dim ganttalan, ssd, ssd1 As Excel.Range, sira2, r, z1, z2 As Integer, gasayfa, yenisayfa As Excel.Worksheet
+    Dim ganttalan, ssd, ssd1 As Excel.Range, sira2, r, z1 As Integer, gasayfa, yenisayfa As Excel.Worksheet
     ''' <summary>
     ''' With ch = 1 the third column is copied as a duration. Otherwise it is an end date, linked
     ''' into S, and the duration is derived in R.

@@ -65,21 +65,17 @@ Module Mirror
     Public Sub mirror1()
 
         Dim alan As Excel.Range
-        Dim satir1, sutun1, satir, sutun, si As Integer
+        Dim satir, sutun, si As Integer
         Dim vbc As Boolean
         Dim ssheet As String
-        Dim sheet1 As Worksheet
         Dim sheet2 As Worksheet
         Dim labelRange As Excel.Range
         Dim sourceRange As Excel.Range
         Dim say As Integer
-        Dim drkm0(4, 100) As Integer
         Dim charty As Chart
-        Dim drkm(1, 100) As String
         Dim usysn As String
         Dim sayi As Integer
 
-        Dim sr1(1, 2) As String
         sayi = 0
         vbc = True
         alan = Globals.ThisAddIn.Application.Selection
@@ -88,9 +84,6 @@ Module Mirror
         vbc = check1(alan, "mirror")
         If vbc = True Then
             ssheet = Globals.ThisAddIn.Application.ActiveSheet.name
-            sheet1 = Globals.ThisAddIn.Application.ActiveSheet
-            satir1 = alan.Row
-            sutun1 = alan.Column
             satir = alan.Rows.Count
             sutun = alan.Columns.Count
             ' The table needs a header row plus at least one data row, and exactly three columns.

@@ -6,10 +6,7 @@ Module Waterfall
     'Alan değişkeni tanımlamaları
     Dim sira As Integer
 
-    Dim gg As String
-    Dim wa, wb, wc, wd, ppp As Integer
-    Dim max1 As Integer
-    Dim min1 As Integer
+    Dim wc, ppp As Integer
 
     Dim renk As Long
 
@@ -93,7 +90,6 @@ Module Waterfall
     Dim sonalan(49) As Range
 
     'Yeni tablonun sayfalarını tutan diziler
-    Dim wfsheetnew(49) As Worksheet
     ''' <summary>
     ''' Like the other per-chart arrays, this one is indexed by chart number 1 to 49; index 0 is
     ''' never used.
@@ -592,13 +588,10 @@ Module Waterfall
     ''' opening 70, changes +20 and -30, running totals 90 and 60, and closing 60.
     ''' </summary>
     Public Sub adim1()
-        Dim i, j As Integer
+        Dim i As Integer
 
         '*******************************************hatalı kod başlangıç
-        wa = ilkalan(wfsayac).row
-        wb = ilkalan(wfsayac).column
         wc = ilkalan(wfsayac).rows.count
-        wd = ilkalan(wfsayac).columns.count
         '*********************************diziye dökme********************
         For i = 2 To wc - 1
             yazilar(wfsayac, i, 1) = ilkalan(wfsayac).Cells(i, 1).value
@@ -788,10 +781,10 @@ Module Waterfall
     ''' <summary>
     ''' Reconnects saved charts after a workbook opens. It finds the helper sheet, rebuilds the
     ''' per-chart ranges from the registry rows and re-assigns each graf-n so its Calculate handler
-    ''' runs again. The local graf here is an Integer and hides the module-level array.
+    ''' runs again.
     ''' </summary>
     Public Sub yeniacilis()
-        Dim sayfa, sayi, graf, c, d As Integer
+        Dim sayfa, sayi, c, d As Integer
         Dim a, k, i, f1, f2, Sayi2 As Integer
         Dim ad1, ad2, formul1, formul2, sayfaad, alanad, alanad2 As String
         Dim bw, bw2 As Boolean
