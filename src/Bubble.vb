@@ -2,8 +2,8 @@ Imports Microsoft.Office.Interop.Excel
 
 Module Bubble
     Public Sub bubbleyap()
-        Dim BlankX As Boolean = True
-        Dim BlankY As Boolean = True
+        Dim NoNegativeX As Boolean = True
+        Dim NoNegativeY As Boolean = True
         Dim IsValid As Boolean = True
         Dim WC As Worksheet
         Dim SH As Range
@@ -25,10 +25,10 @@ Module Bubble
                 For i As Integer = 1 To Count - 1
                     ' R(2) is the header cell of column 2, and .Item(i + 1) moves i rows below it,
                     ' so i from 1 to Count - 1 covers the data rows.
-                    ' BlankX stays True only if no negative X is found, and that later pins the X
-                    ' axis minimum to 0.
-                    If R.Item(2).Item(i + 1).value < 0 Then BlankX = False
-                    If R.Item(3).Item(i + 1).value < 0 Then BlankY = False
+                    ' NoNegativeX stays True only if no negative X is found, and that later pins the
+                    ' X axis minimum to 0.
+                    If R.Item(2).Item(i + 1).value < 0 Then NoNegativeX = False
+                    If R.Item(3).Item(i + 1).value < 0 Then NoNegativeY = False
                 Next
 
                 Globals.ThisAddIn.Application.ActiveSheet.Shapes.AddChart.Select()
@@ -123,8 +123,8 @@ Module Bubble
                     .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).MajorGridlines.Delete()
 
                     ' The axis starts at 0 only when no negative value was seen in that column.
-                    If BlankX = True Then .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlCategory, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).minimumscale = 0
-                    If BlankY = True Then .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).minimumscale = 0
+                    If NoNegativeX = True Then .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlCategory, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).minimumscale = 0
+                    If NoNegativeY = True Then .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary).minimumscale = 0
                 End With
 
                 ' This places a size caption near the right edge, halfway down the 500 x 300 chart

@@ -7,10 +7,10 @@ Module Gantt
     ''' into S, and the duration is derived in R.
     ''' </summary>
     Sub gant1(ByVal ch As Integer)
-        Dim programratio, devamet As Boolean
+        Dim gecerli, devamet As Boolean
         Dim renk(5) As Long
-        Dim q As String, ad, ad1, ps As Integer
-        programratio = True
+        Dim sayfaadi As String, ad, ad1, ps As Integer
+        gecerli = True
         renk(1) = RGB(204, 5, 5)
         renk(2) = RGB(5, 188, 88)
         renk(3) = RGB(5, 121, 204)
@@ -18,8 +18,8 @@ Module Gantt
         renk(5) = RGB(121, 55, 171)
         gasayfa = Globals.ThisAddIn.Application.ActiveSheet
         ganttalan = Globals.ThisAddIn.Application.Selection
-        programratio = check1(ganttalan, "gantt" + ch.ToString)
-        If programratio = True Then
+        gecerli = check1(ganttalan, "gantt" + ch.ToString)
+        If gecerli = True Then
             devamet = (ganttalan.Rows.Count > 1) And (ganttalan.Columns.Count = 3)
             If devamet = True Then
                 ganttalan.Copy()
@@ -143,8 +143,8 @@ Module Gantt
 
                 If devamet = True Then
                     ' sira2 grows on every run, so each chart sheet gets a distinct name.
-                    q = "PXGA" + sira2.ToString
-                    Globals.ThisAddIn.Application.ActiveChart.Location(XlChartLocation.xlLocationAsNewSheet, q)
+                    sayfaadi = "PXGA" + sira2.ToString
+                    Globals.ThisAddIn.Application.ActiveChart.Location(XlChartLocation.xlLocationAsNewSheet, sayfaadi)
                     ThisAddIn.formum(ThisAddIn.ps).Hide()
                 Else
                     Globals.ThisAddIn.Application.ActiveChart.ChartArea.Select()

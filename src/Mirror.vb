@@ -66,23 +66,23 @@ Module Mirror
 
         Dim alan As Excel.Range
         Dim satir, sutun, si As Integer
-        Dim vbc As Boolean
+        Dim gecerli As Boolean
         Dim ssheet As String
         Dim sheet2 As Worksheet
         Dim labelRange As Excel.Range
         Dim sourceRange As Excel.Range
         Dim say As Integer
         Dim charty As Chart
-        Dim usysn As String
+        Dim sayfaadi As String
         Dim sayi As Integer
 
         sayi = 0
-        vbc = True
+        gecerli = True
         alan = Globals.ThisAddIn.Application.Selection
         ' check1 decides whether the selection is usable. A False result is reported as
         ' non-numeric data, and it is checked before the shape of the selection.
-        vbc = check1(alan, "mirror")
-        If vbc = True Then
+        gecerli = check1(alan, "mirror")
+        If gecerli = True Then
             ssheet = Globals.ThisAddIn.Application.ActiveSheet.name
             satir = alan.Rows.Count
             sutun = alan.Columns.Count
@@ -245,8 +245,8 @@ Module Mirror
                 ' When DialogMR.ys3 is set, the chart moves to a new chart sheet named "PXMR" plus
                 ' the chart number.
                 If DialogMR.ys3 = True Then
-                    usysn = "PXMR" & sayi.ToString
-                    Globals.ThisAddIn.Application.ActiveChart.Location(XlChartLocation.xlLocationAsNewSheet, usysn)
+                    sayfaadi = "PXMR" & sayi.ToString
+                    Globals.ThisAddIn.Application.ActiveChart.Location(XlChartLocation.xlLocationAsNewSheet, sayfaadi)
                     ThisAddIn.formum(ThisAddIn.ps).Hide()
                 Else
                     Globals.ThisAddIn.Application.ActiveChart.ChartArea.Select()
@@ -539,12 +539,12 @@ Module Mirror
     ''' </summary>
     Public Sub guncelle(ByVal nr As Integer)
 
-        Dim vbc As Boolean
+        Dim gecerli As Boolean
         Dim chart As String
         Dim cname As String
         Dim alan As Excel.Range
         Dim sayfa, m, p As Integer
-        vbc = True
+        gecerli = True
 
         ' Column E row nr holds the T:X address written by mirror1.
         chart = Globals.ThisAddIn.Application.Worksheets(wftrad).cells(nr, 5).value
@@ -554,8 +554,8 @@ Module Mirror
 
         ' check1 runs again on the whole T:X block. A False result shows the same message as
         ' creation and leaves the chart unchanged.
-        vbc = check1(alan, "mirror")
-        If vbc = True Then
+        gecerli = check1(alan, "mirror")
+        If gecerli = True Then
 
             cname = "MR" + nr.ToString
             sayfa = Globals.ThisAddIn.Application.Worksheets.Count

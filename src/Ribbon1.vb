@@ -146,20 +146,20 @@ Public Class Ribbon1
 
     Private Sub Button14_Click(sender As Object, e As RibbonControlEventArgs) Handles Button144.Click, Button14.Click
 
-        Dim suable As Integer
+        Dim slot As Integer
 
         ' Looks for the pane slot whose handle matches this Excel window. Slots 1 to 50 are
-        ' checked, a later match wins, and if none matches suable stays 0.
+        ' checked, a later match wins, and if none matches slot stays 0.
         For j = 1 To 50
-            If ThisAddIn.hand(j) = Globals.ThisAddIn.Application.Hwnd Then suable = j
+            If ThisAddIn.hand(j) = Globals.ThisAddIn.Application.Hwnd Then slot = j
         Next j
 
 
         ' The old pane form is disposed and a new Form1 fills its slot, owned by ynp of the same
         ' slot. Both the Fix and Refresh buttons run this.
-        ThisAddIn.formum(suable).Dispose()
-        ThisAddIn.formum(suable) = New Form1
-        ThisAddIn.formum(suable).Show(ThisAddIn.ynp(suable))
+        ThisAddIn.formum(slot).Dispose()
+        ThisAddIn.formum(slot) = New Form1
+        ThisAddIn.formum(slot).Show(ThisAddIn.ynp(slot))
 
     End Sub
 

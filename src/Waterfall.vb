@@ -113,7 +113,7 @@ Module Waterfall
     ''' closing total row.
     ''' </summary>
     Public Sub kontrol()
-        Dim malesef As Boolean = True
+        Dim gecerli As Boolean = True
         'Girilebilecek WFChart sayısı kontrolü
         If wfsayac < 49 Then
             'Seçilen Kullanıcıdan alınan Tablonun odrnek düzene uygun olup olmadıgı kontrolu
@@ -125,12 +125,12 @@ Module Waterfall
                 ilkalan(wfsayac) = Globals.ThisAddIn.Application.Selection
                 'Yanlış Değer girilmesi kontrolü
                 Try
-                    ' If check1 throws, malesef keeps its initial True and the table is processed.
-                    malesef = check1(ilkalan(wfsayac), "wf")
+                    ' If check1 throws, gecerli keeps its initial True and the table is processed.
+                    gecerli = check1(ilkalan(wfsayac), "wf")
                 Catch hata As Exception
                 End Try
 
-                If malesef = True Then
+                If gecerli = True Then
                     ilksayfa(wfsayac) = Globals.ThisAddIn.Application.ActiveSheet
 
                     ' sayfayap runs before the source sheet is selected, so wfsayfa captures the
@@ -205,7 +205,7 @@ Module Waterfall
         Dim maxrow As Integer
         Dim maxcol As Integer
         Dim i As Integer
-        Dim gg As String
+        Dim sayfaadi As String
 
         maxrow = ilkalan(wfsayac).rows.count
         maxcol = ilkalan(wfsayac).columns.count
@@ -384,8 +384,8 @@ Module Waterfall
 
         '********************************************Yeni sayfa oluştur
         If DialogWF.ys1 = True Then
-            gg = "PXWF" & wfsayac.ToString
-            Globals.ThisAddIn.Application.ActiveChart.Location(Where:=XlChartLocation.xlLocationAsNewSheet, Name:=gg)
+            sayfaadi = "PXWF" & wfsayac.ToString
+            Globals.ThisAddIn.Application.ActiveChart.Location(Where:=XlChartLocation.xlLocationAsNewSheet, Name:=sayfaadi)
             ThisAddIn.formum(ThisAddIn.ps).Hide()
         End If
 
@@ -547,16 +547,16 @@ Module Waterfall
     ''' path. The next new chart takes its number from that value.
     ''' </summary>
     Public Sub hadi(ByVal wfs As Integer, ByVal grf As Chart)
-        Dim malesef As Boolean = True
-        Dim i As Integer = wfsayac
+        Dim gecerli As Boolean = True
+        Dim eskisayac As Integer = wfsayac
         wfsayac = wfs
         'Yanlış Değer girilmesi kontrolü
         Try
-            malesef = check1(ilkalan(wfsayac), "wf")
+            gecerli = check1(ilkalan(wfsayac), "wf")
         Catch hata As Exception
         End Try
 
-        If malesef = True Then
+        If gecerli = True Then
             ilksayfa(wfsayac).Activate()
 
             ' Events are off while the helper cells are rewritten, so these writes do not raise
@@ -569,11 +569,11 @@ Module Waterfall
                 Call Waterfall.grafikyenile(grf)
             Finally
                 Globals.ThisAddIn.Application.EnableEvents = True
-                wfsayac = i
+                wfsayac = eskisayac
             End Try
             ilksayfa(wfs).Activate()
         Else
-            wfsayac = i
+            wfsayac = eskisayac
             MsgBox("Non-numeric value for numeric field in Table", , "Data Table Error")
         End If
 
