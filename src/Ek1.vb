@@ -61,8 +61,8 @@ Module Ek1
     ''' Returns True only when every checked cell passes, and checking goes on after a failure. Row
     ''' 1 is skipped as a header except for "donut".
     ''' </summary>
-    Function check1(ByVal x As Excel.Range, ByVal m As String) As Object
-        Dim bolgen As Boolean = True
+    Function check1(ByVal x As Excel.Range, ByVal m As String) As Boolean
+        Dim gecerli As Boolean = True
 
 
         ' Column 2 must hold dates and column 3 numbers.
@@ -70,7 +70,7 @@ Module Ek1
             For i = 2 To x.Rows.Count
                 If IsNumeric(x(i, 3).value) And IsDate(x(i, 2).value) Then
                 Else
-                    bolgen = False
+                    gecerli = False
                 End If
 
             Next
@@ -80,7 +80,7 @@ Module Ek1
                 For j = 2 To x.Columns.Count
                     If IsDate(x(i, j).value) Then
                     Else
-                        bolgen = False
+                        gecerli = False
                     End If
 
                 Next
@@ -90,7 +90,7 @@ Module Ek1
             For i = 1 To x.Rows.Count
                 If IsNumeric(x(i, 3).value) Then
                 Else
-                    bolgen = False
+                    gecerli = False
                 End If
 
             Next
@@ -100,14 +100,14 @@ Module Ek1
                 For j = 2 To x.Columns.Count
                     If IsNumeric(x(i, j).value) Then
                     Else
-                        bolgen = False
+                        gecerli = False
                     End If
 
                 Next
             Next
         End If
 
-        Return bolgen
+        Return gecerli
     End Function
     Sub koru(ByVal s As Excel.Worksheet)
         ' Unprotecting needs the same password.

@@ -10,7 +10,6 @@ Module Gantt
         Dim gecerli, devamet As Boolean
         Dim renk(5) As Long
         Dim sayfaadi As String, ad, ad1, ps As Integer
-        gecerli = True
         renk(1) = RGB(204, 5, 5)
         renk(2) = RGB(5, 188, 88)
         renk(3) = RGB(5, 121, 204)

@@ -77,7 +77,6 @@ Module Mirror
         Dim sayi As Integer
 
         sayi = 0
-        gecerli = True
         alan = Globals.ThisAddIn.Application.Selection
         ' check1 decides whether the selection is usable. A False result is reported as
         ' non-numeric data, and it is checked before the shape of the selection.
@@ -544,7 +543,6 @@ Module Mirror
         Dim cname As String
         Dim alan As Excel.Range
         Dim sayfa, m, p As Integer
-        gecerli = True
 
         ' Column E row nr holds the T:X address written by mirror1.
         chart = Globals.ThisAddIn.Application.Worksheets(wftrad).cells(nr, 5).value
