@@ -7,7 +7,7 @@ Module Gantt
     ''' into S, and the duration is derived in R.
     ''' </summary>
     Sub gant1(ByVal ch As Integer)
-        Dim gecerli, devamet As Boolean
+        Dim gecerli As Boolean
         Dim renk(5) As Long
         Dim sayfaadi As String, ad, ad1, ps As Integer
         renk(1) = RGB(204, 5, 5)
@@ -19,13 +19,11 @@ Module Gantt
         ganttalan = Globals.ThisAddIn.Application.Selection
         gecerli = check1(ganttalan, "gantt" + ch.ToString)
         If gecerli = True Then
-            devamet = (ganttalan.Rows.Count > 1) And (ganttalan.Columns.Count = 3)
-            If devamet = True Then
+            If (ganttalan.Rows.Count > 1) And (ganttalan.Columns.Count = 3) Then
                 ganttalan.Copy()
-                ' True only when varmi is False, so the helper sheet is created once and later
-                ' runs reuse it, continuing from the row count kept in I2.
-                devamet = varmi = False
-                If devamet = True Then
+                ' The helper sheet is created once, and later runs reuse it, continuing from the
+                ' row count kept in I2.
+                If varmi = False Then
                     yenisayfa = Globals.ThisAddIn.Application.Worksheets.Add
                     yenisayfa.Name = wftrad
                     varmi = True
@@ -59,8 +57,7 @@ Module Gantt
                         Next
                         Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ad, 16 + ganttalan.Columns.Count) = "='" + gasayfa.Name + "'!" + ganttalan(ganttalan.Columns.Count)(ad).address
                         Globals.ThisAddIn.Application.Worksheets(wftrad).cells(sira2 + ad, 16 + ganttalan.Columns.Count).numberformat = "General"
-                        devamet = (ad > 1)
-                        If devamet = True Then
+                        If ad > 1 Then
                             ' From the second row on, R gets end minus start as the duration. For
                             ' example, a start of 45000 and an end of 45010 give 10 days. Row 1 is
                             ' the header and is skipped.
@@ -138,9 +135,8 @@ Module Gantt
 
 
                 Next
-                devamet = DialogGA.ys2
 
-                If devamet = True Then
+                If DialogGA.ys2 = True Then
                     ' sira2 grows on every run, so each chart sheet gets a distinct name.
                     sayfaadi = "PXGA" + sira2.ToString
                     Globals.ThisAddIn.Application.ActiveChart.Location(XlChartLocation.xlLocationAsNewSheet, sayfaadi)

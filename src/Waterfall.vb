@@ -787,7 +787,6 @@ Module Waterfall
         Dim sayfa, sayi, c, d As Integer
         Dim a, k, i, f1, f2, Sayi2 As Integer
         Dim ad1, ad2, formul1, formul2, sayfaad, alanad, alanad2 As String
-        Dim bw, bw2 As Boolean
         ' The active sheet may be a chart sheet, and its selection a chart area.
         Dim appac As Object = Globals.ThisAddIn.Application.ActiveSheet
         Dim ilk As Object = Globals.ThisAddIn.Application.Selection
@@ -806,8 +805,7 @@ Module Waterfall
 
         If varmi = True Then
             For a = 1 To 100
-                bw = String.IsNullOrEmpty(yenisayfa.cells(a, 1).value)
-                If bw = True Then
+                If String.IsNullOrEmpty(yenisayfa.cells(a, 1).value) Then
                     ' Setting a to 100 ends the loop at the first empty registry row.
                     a = 100
                 Else
@@ -825,12 +823,10 @@ Module Waterfall
                     ' "!". Example: "=+'Data'!$A$1:$C$5" gives f1 = 1, f2 = 8 and c = 17, so the
                     ' sheet name, its quotes trimmed, is "Data" and the range is "$A$1:$C$5".
                     For k = 1 To c
-                        bw2 = (formul1(k) = "+")
-                        If bw2 = True Then
+                        If formul1(k) = "+" Then
                             f1 = k
                         End If
-                        bw2 = (formul1(k) = "!")
-                        If bw2 = True Then
+                        If formul1(k) = "!" Then
                             f2 = k
                         End If
                     Next k
