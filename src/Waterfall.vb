@@ -203,12 +203,10 @@ Module Waterfall
 
         '************************Grafigi Oluştur*******************************
         Dim maxrow As Integer
-        Dim maxcol As Integer
         Dim i As Integer
         Dim sayfaadi As String
 
         maxrow = ilkalan(wfsayac).rows.count
-        maxcol = ilkalan(wfsayac).columns.count
         yenisayfa.activate()
         For i = 2 To maxrow
             ' Columns N and O link back to source columns 2 and 3. They lie inside the chart's
@@ -787,9 +785,8 @@ Module Waterfall
         Dim sayfa, sayi, c, d As Integer
         Dim a, k, i, f1, f2, Sayi2 As Integer
         Dim ad1, ad2, formul1, formul2, sayfaad, alanad, alanad2 As String
-        ' The active sheet may be a chart sheet, and its selection a chart area.
+        ' The active sheet may be a chart sheet.
         Dim appac As Object = Globals.ThisAddIn.Application.ActiveSheet
-        Dim ilk As Object = Globals.ThisAddIn.Application.Selection
 
         varmi = False
         sayfa = Globals.ThisAddIn.Application.Worksheets.Count
