@@ -612,13 +612,11 @@ Module Mirror
     ''' the workbook, so without this step reopened charts would no longer refresh on recalculation.
     ''' </summary>
     Public Sub mirroracilis()
-        Dim satir As Integer
         Dim cname As String
         Dim kname As Integer
         Dim sayfa, m, p As Integer
         ' This does nothing unless the shared flag says the hidden sheet exists.
         If Waterfall.varmi = True Then
-            satir = Globals.ThisAddIn.Application.Worksheets(wftrad).Range("I4").Value
             sayfa = Globals.ThisAddIn.Application.Worksheets.Count
             For m = 1 To sayfa
                 p = Globals.ThisAddIn.Application.Worksheets(m).chartobjects.count
